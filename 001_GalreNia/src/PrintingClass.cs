@@ -10,6 +10,8 @@ namespace GalreNia
 	[ComImport, Guid("C0509852-DC72-4620-A975-0CCD0A851142"), ComSourceInterfaces("GalreNia.__Printing\0\0"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FControl)]
 	public class PrintingClass : _Printing, Printing, __Printing_Event
 	{
+		extern void _Printing._VtblGap7_482();
+
 		/// <summary>
 		/// Calls go by DISPID, so these numbers must match the component's type library.
 		/// </summary>
