@@ -1,0 +1,56 @@
+Imports System.Reflection
+
+''' <summary>
+''' Starts Ordrevindue as its entry point does (My.MyApplication on an STA thread, with Form1's
+''' default instance as the main window) and ends it as "Afslut" does.
+''' </summary>
+Public NotInheritable Class RunningApp
+    Implements IDisposable
+
+    Public Form As Form1
+    Private ReadOnly thread As Thread
+
+    Public Sub New()
+        Dim loaded As New ManualResetEventSlim()
+        thread = New Thread(Sub()
+                                Form = Global.Ordrevindue.My.MyProject.Forms.Form1
+                                AddHandler Form.Load, Sub() loaded.Set()
+                                Call New Global.Ordrevindue.My.MyApplication().Run(New String() {})
+                            End Sub)
+        thread.SetApartmentState(ApartmentState.STA)
+        thread.IsBackground = True
+        thread.Start()
+        Assert.True(loaded.Wait(30000), "Ordrevindue did not start")
+    End Sub
+
+    Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(Form.Invoke(f), T)
+    End Function
+
+    Public Sub Ui(ByVal a As Action)
+        Form.Invoke(a)
+    End Sub
+
+    Public ReadOnly Property Log As String
+        Get
+            Return Ui(Function() Form.tbLog.Text)
+        End Get
+    End Property
+
+    Public Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 15)
+        Dim deadline As Date = Now.AddSeconds(seconds)
+        While Not condition()
+            Assert.True(Now < deadline, "Timed out waiting")
+            Thread.Sleep(100)
+        End While
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui(Sub()
+               GetType(Form1).GetField("AllowEndProgram", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, True)
+               Form.Close()
+           End Sub)
+        thread.Join(10000)
+    End Sub
+
+End Class

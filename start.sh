@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds and starts Ordrevindue under Mono as a Danish user does. Without a DISPLAY it starts its own
+# X desktop (Xvfb :99 with openbox and the trayer tray). Diamond Basic's C: drive is $OLEDB_DRIVE.
+set -e
+cd "$(dirname "$0")"
+dotnet build Ordrevindue.slnx -v q -nologo
+if [ -z "$DISPLAY" ]; then
+  export DISPLAY=:99
+  Xvfb :99 -screen 0 1024x768x24 > /dev/null 2>&1 &
+  sleep 2
+  openbox > /dev/null 2>&1 &
+  trayer --edge bottom --align right --widthtype pixel --width 120 --heighttype pixel --height 24 > /dev/null 2>&1 &
+  sleep 2
+fi
+export LANG=da_DK.UTF-8 MONO_IOMAP=all OLEDB_DRIVE="${OLEDB_DRIVE:-$HOME/.ordrevindue/C}"
+mkdir -p "$OLEDB_DRIVE/Diamond/Basic"
+exec mono 003_Ordrevindue/src/bin/Debug/net48/Ordrevindue.exe
