@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds and starts Ordrevindue under Mono as a Danish user does. Without a DISPLAY it starts its own
-# X desktop (Xvfb :99 with openbox and the trayer tray). Diamond Basic's C: drive is $OLEDB_DRIVE.
+# X desktop (Xvfb :99 with openbox and the trayer tray). Diamond Basic's C: drive is $OLEDB_DRIVE,
+# the spooler's printers are files in $WINSPOOL_DIR.
 set -e
 cd "$(dirname "$0")"
 dotnet build Ordrevindue.slnx -v q -nologo
@@ -12,6 +13,8 @@ if [ -z "$DISPLAY" ]; then
   trayer --edge bottom --align right --widthtype pixel --width 120 --heighttype pixel --height 24 > /dev/null 2>&1 &
   sleep 2
 fi
-export LANG=da_DK.UTF-8 MONO_IOMAP=all OLEDB_DRIVE="${OLEDB_DRIVE:-$HOME/.ordrevindue/C}"
-mkdir -p "$OLEDB_DRIVE/Diamond/Basic"
-exec mono 003_Ordrevindue/src/bin/Debug/net48/Ordrevindue.exe
+bin=$PWD/003_Ordrevindue/src/bin/Debug/net48
+export LANG=da_DK.UTF-8 MONO_IOMAP=all LD_PRELOAD=$bin/libptymodem.so
+export OLEDB_DRIVE="${OLEDB_DRIVE:-$HOME/.ordrevindue/C}" WINSPOOL_DIR="${WINSPOOL_DIR:-$HOME/.ordrevindue/spool}"
+mkdir -p "$OLEDB_DRIVE/Diamond/Basic" "$WINSPOOL_DIR"
+exec mono $bin/Ordrevindue.exe

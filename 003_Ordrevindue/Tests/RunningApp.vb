@@ -45,6 +45,21 @@ Public NotInheritable Class RunningApp
         End While
     End Sub
 
+    ''' <summary>
+    ''' Waits for a message box, closes it and returns its text.
+    ''' </summary>
+    Public Function CloseMessageBox() As String
+        Dim box As Form = Nothing
+        WaitFor(Function()
+                    box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                    Return box IsNot Nothing
+                End Function)
+        Return Ui(Function()
+                      box.Close()
+                      Return box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
+                  End Function)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui(Sub()
                GetType(Form1).GetField("AllowEndProgram", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, True)

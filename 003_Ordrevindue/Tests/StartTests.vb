@@ -1,17 +1,20 @@
+Imports System.Text.RegularExpressions
 Imports Microsoft.Win32
 
 Public Class StartTests
 
-    Private Shared Function TrayPanel() As String
+    ' The number of icons docked in the tray: trayer's "panel" window and each icon's socket have children.
+    Private Shared Function TrayIcons() As Integer
         Dim xwininfo As Process = Process.Start(New ProcessStartInfo("xwininfo", "-name panel -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Return xwininfo.StandardOutput.ReadToEnd()
+        Return Regex.Matches(xwininfo.StandardOutput.ReadToEnd(), "\d+ child(ren)?:").Count - 1
     End Function
 
     <Fact>
     Public Sub StartShowsTheTrayIconAndLogsTheStart()
+        Dim iconsBefore As Integer = TrayIcons()
         Using app As New RunningApp
             RunningApp.WaitFor(Function() app.Log.Contains("CLIENT: Starter Ordrevindue - Version 3.26..."))
-            RunningApp.WaitFor(Function() TrayPanel().Contains("2 children"))
+            RunningApp.WaitFor(Function() TrayIcons() = iconsBefore + 1)
         End Using
     End Sub
 

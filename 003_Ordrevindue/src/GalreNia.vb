@@ -1,7 +1,8 @@
 ''' <summary>
 ''' These are Win32 spooler entry points used by PrintText, declared with the ANSI ("A") names. An
-''' ANSI Declare sends each string character as one byte in the system code page. WritePrinter's buf
-''' is a byte count. EndDocPrinter is declared as Long here, so callers test it against 0.
+''' ANSI Declare sends each string character as one byte in the system code page. WritePrinter takes
+''' its data as bytes in that code page, as a string stops at its first NUL under Mono; buf is a
+''' character count. EndDocPrinter is declared as Long here, so callers test it against 0.
 ''' </summary>
 Public Class GalreNia
 
@@ -33,7 +34,7 @@ Public Class GalreNia
     'WritePrinter  : Write binary data/test to a spooled printer
     Declare Function WritePrinter Lib "winspool.drv" _
               (ByVal hPrinter As Integer, _
-               ByVal data As String, _
+               ByVal data As Byte(), _
                ByVal buf As Integer, _
                ByRef pcWritten As Integer) As Boolean
 

@@ -270,7 +270,7 @@ Public Class SolrizaPosPrint
         End If
 
         'Write data to buffer
-        If (Not spd.WritePrinter(hPrinter, str, str.Length, Length)) Then
+        If (Not spd.WritePrinter(hPrinter, System.Text.Encoding.Default.GetBytes(str), str.Length, Length)) Then
             PrintText = Err.LastDllError
             Exit Function
         End If
