@@ -111,6 +111,10 @@ Public Class Form1
         ' Sæt timeout for internet til 60 sekunder
         timeoutServer = 60
 
+        ' Lad javascript på siderne udskrive bon
+        Me.wbOrder.ObjectForScripting = SolrizaJS
+        Me.wbWeb.ObjectForScripting = SolrizaJS
+
         ' Navigate til order_state
         Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Me.tbUsername.Text & "&password=" & Me.tbPassword.Text & "&version=" & program_version)
 
@@ -539,7 +543,7 @@ Public Class Form1
                         ' Clicked reject, så det skal gøres nu...
 
                         ' Afvis ordre
-                        Dim response As Array = server_request("REJECT_ORDER", current_order_data(1), "")
+                        Dim response As Array = server_request("REJECT_ORDER", current_order_data(1), newOrderDialog.reject_reason)
                         add_log("CLIENT", "REJECT_ORDER|" & current_order_data(1) & "|" & newOrderDialog.reject_reason)
                         If response(0) = "REJECT_OK" Then
                             state_text = "Bestillingsnr. " & current_order_data(1) & " afvist..."
