@@ -12,13 +12,6 @@ Public Class PrintTests
         Return app
     End Function
 
-    Private Shared Function SpoolFolder() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(folder)
-        Environment.SetEnvironmentVariable("WINSPOOL_DIR", folder)
-        Return folder
-    End Function
-
     ''' <summary>
     ''' A receipt printer on a serial port: a pty that socat links as /dev/ttyUSB9 and whose
     ''' other end socat copies to standard output.
@@ -28,6 +21,12 @@ Public Class PrintTests
         RunningApp.WaitFor(Function() File.Exists("/dev/ttyUSB9"))
         Return socat
     End Function
+
+    Private Shared Sub Unplug(ByVal printer As Process)
+        printer.Kill()
+        printer.WaitForExit()
+        File.Delete("/dev/ttyUSB9")
+    End Sub
 
     Private Shared Function Received(ByVal printer As Process, ByVal count As Integer) As Byte()
         Dim bytes(count - 1) As Byte
@@ -45,7 +44,7 @@ Public Class PrintTests
 
     <Fact>
     Public Sub TestPrintToBonprintSpoolsTheReceiptAndReportsAMissingFolder()
-        Dim folder As String = SpoolFolder()
+        Dim folder As String = RunningApp.NewFolder("WINSPOOL_DIR")
         Using app As RunningApp = PrintPort("bonprint")
             app.Ui(Sub() app.Form.buttonTestPrint.PerformClick())
             Dim spooled As String = Directory.GetFiles(folder).Single()
@@ -63,7 +62,7 @@ Public Class PrintTests
             app.Ui(Sub() app.Form.buttonTestPrint.PerformClick())
             Dim expected As Byte() = Encoding.ASCII.GetBytes(New SolrizaPosPrint().ParsePosData(TestPrint))
             Assert.Equal(expected, Received(printer, expected.Length))
-            printer.Kill()
+            Unplug(printer)
         End Using
     End Sub
 
@@ -76,14 +75,13 @@ Public Class PrintTests
 
     <Fact>
     Public Sub ScriptPrintsAReceiptAndReportsAFailureAsFalse()
-        Dim folder As String = SpoolFolder()
+        Dim folder As String = RunningApp.NewFolder("WINSPOOL_DIR")
         Using printer As Process = SerialPrinter(), app As RunningApp = PrintPort("bonprint")
             Dim script As New SolrizaJavascript
             Assert.True(app.Ui(Function() script.PrintPosData("Kvittering")))
             Assert.Contains("Kvittering", File.ReadAllText(Directory.GetFiles(folder).Single()))
 
-            printer.Kill()
-            printer.WaitForExit()
+            Unplug(printer)
             app.Ui(Sub() app.Form.cbPrintPort.Text = "/dev/ttyUSB9")
             Assert.False(app.Ui(Function() script.PrintPosData("Kvittering")))
             RunningApp.WaitFor(Function() app.Log.Contains("JAVASCRIPT: "))

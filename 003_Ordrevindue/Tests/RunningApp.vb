@@ -46,14 +46,32 @@ Public NotInheritable Class RunningApp
     End Sub
 
     ''' <summary>
+    ''' A new empty folder, named by the environment variable.
+    ''' </summary>
+    Public Shared Function NewFolder(ByVal variable As String) As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(folder)
+        Environment.SetEnvironmentVariable(variable, folder)
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' Waits for a window of the type to be shown.
+    ''' </summary>
+    Public Shared Function OpenForm(ByVal typeName As String) As Form
+        Dim found As Form = Nothing
+        WaitFor(Function()
+                    found = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
+                    Return found IsNot Nothing
+                End Function)
+        Return found
+    End Function
+
+    ''' <summary>
     ''' Waits for a message box, closes it and returns its text.
     ''' </summary>
     Public Function CloseMessageBox() As String
-        Dim box As Form = Nothing
-        WaitFor(Function()
-                    box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                    Return box IsNot Nothing
-                End Function)
+        Dim box As Form = OpenForm("MessageBoxForm")
         Return Ui(Function()
                       box.Close()
                       Return box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)

@@ -17,7 +17,6 @@ namespace Mono.WebKit
 	public sealed class WebBrowser : IWebBrowser, INavigation
 	{
 		private Control owner;
-		private string url;
 		private int navigations;
 
 		public bool Load(IntPtr handle, int width, int height)
@@ -58,19 +57,27 @@ namespace Mono.WebKit
 				{
 					// As a browser shows its error page, the navigation still completes.
 				}
-				owner.BeginInvoke((MethodInvoker)delegate
+				try
 				{
-					if (navigation != navigations)
-					{
-						return;
-					}
-					url = address;
-					if (LoadStarted != null) LoadStarted(this, new LoadStartedEventArgs(address, ""));
-					Document = (IDocument)new LoadedDocument(address).GetTransparentProxy();
-					if (LoadCommited != null) LoadCommited(this, new LoadCommitedEventArgs(address));
-					if (LoadFinished != null) LoadFinished(this, new LoadFinishedEventArgs(address));
-				});
+					owner.BeginInvoke((MethodInvoker)delegate { Loaded(navigation, address); });
+				}
+				catch (InvalidOperationException)
+				{
+					// The control was closed while the page loaded.
+				}
 			});
+		}
+
+		private void Loaded(int navigation, string address)
+		{
+			if (navigation != navigations)
+			{
+				return;
+			}
+			if (LoadStarted != null) LoadStarted(this, new LoadStartedEventArgs(address, ""));
+			Document = (IDocument)new LoadedDocument(address).GetTransparentProxy();
+			if (LoadCommited != null) LoadCommited(this, new LoadCommitedEventArgs(address));
+			if (LoadFinished != null) LoadFinished(this, new LoadFinishedEventArgs(address));
 		}
 
 		public void Go(string address, LoadFlags flags)
@@ -78,16 +85,9 @@ namespace Mono.WebKit
 			Go(address);
 		}
 
-		public void Reload()
-		{
-			if (url != null) Go(url);
-		}
-
-		public void Reload(ReloadOption option)
-		{
-			Reload();
-		}
-
+		// Mono's WebBrowser reloads on every repaint (Refresh); with nothing drawn there is nothing to reload.
+		public void Reload() { }
+		public void Reload(ReloadOption option) { }
 		public void Shutdown() { }
 		public void FocusIn(FocusOption focus) { }
 		public void FocusOut() { }
