@@ -18,6 +18,7 @@ port=${ORDER_SERVER_PORT:-18080}
 mono stubs/OrderServer/bin/Debug/net48/OrderServer.exe $port "${ORDER_USERNAME:-pizza}" "${ORDER_PASSWORD:-hemmelig}" &
 trap "kill $!" EXIT
 bin=$PWD/003_Ordrevindue/src/bin/Debug/net48
+[ -d /dev/snd ] || export ALSA_CONFIG_PATH=$PWD/stubs/asound.conf
 export LANG=da_DK.UTF-8 MONO_IOMAP=all LD_PRELOAD=$bin/libptymodem.so http_proxy=http://127.0.0.1:$port MONO_BROWSER_ENGINE=webkit
 export OLEDB_DRIVE="${OLEDB_DRIVE:-$HOME/.ordrevindue/C}" WINSPOOL_DIR="${WINSPOOL_DIR:-$HOME/.ordrevindue/spool}"
 mkdir -p "$OLEDB_DRIVE/Diamond/Basic" "$WINSPOOL_DIR"

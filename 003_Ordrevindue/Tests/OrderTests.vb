@@ -17,7 +17,6 @@ Public Class OrderTests
         SaveSetting("Veldatec", "Settings", "AutoConfirm", "false")
         SaveSetting("Veldatec", "Settings", "PrintCopy", "false")
         SaveSetting("Veldatec", "Settings", "Diamond", "true")
-        SaveSetting("Veldatec", "Settings", "Sound", "false")
     End Sub
 
     Private Function Diamond(ByVal sql As String) As String
@@ -89,7 +88,8 @@ Public Class OrderTests
     <Fact>
     Public Sub PopUpConfirmsRejectsWithAReasonAndShowsTheOrder()
         Using server As New ShopServer, app As New RunningApp
-            app.Ui(Sub() app.Form.WindowState = FormWindowState.Minimized)
+            app.Ui(Sub() app.Form.MenuItem1.PerformClick())
+            app.Ui(Sub() app.Form.Close())
             RunningApp.WaitFor(Function() Not app.Ui(Function() app.Form.Visible))
             server.Queue(Order1001)
             Click(CType(RunningApp.OpenForm("NewOrder"), NewOrder).Button1)

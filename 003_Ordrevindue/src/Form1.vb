@@ -53,6 +53,7 @@ Public Class Form1
         If Not e.CloseReason = CloseReason.WindowsShutDown And AllowEndProgram = False Then
             e.Cancel = True
             Me.WindowState = FormWindowState.Minimized
+            Me.Hide()
         Else
             ' Luk Ordrevindue og child vinduer
 
