@@ -3,7 +3,7 @@ Imports System.Net
 
 ''' <summary>
 ''' The order server stand-in (stubs/OrderServer) on port 18080, the proxy that test.sh gives the
-''' program, with the login pizza/hemmelig.
+''' program, with the login pizza/hemmelig and the web menu given.
 ''' </summary>
 Public NotInheritable Class ShopServer
     Implements IDisposable
@@ -12,9 +12,10 @@ Public NotInheritable Class ShopServer
 
     Public Sub New(Optional ByVal menu As String = "")
         Dim exe As String = Path.Combine(Path.GetDirectoryName(GetType(ShopServer).Assembly.Location), "OrderServer.exe")
-        server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ 18080 pizza hemmelig") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim menuFile As String = Path.GetTempFileName()
+        File.WriteAllText(menuFile, menu)
+        server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ 18080 pizza hemmelig """ & menuFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         server.StandardOutput.ReadLine()
-        Send("menu", menu)
     End Sub
 
     Private Shared Function Send(ByVal path As String, Optional ByVal body As String = Nothing) As String

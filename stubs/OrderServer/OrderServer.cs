@@ -1,12 +1,12 @@
 // Stand-in for the shop's two servers, orders.example (orders and the web menu) and portal.example
 // (pages), which the program reaches through this as its HTTP proxy: http_proxy=http://127.0.0.1:PORT.
-// It holds one login, a queue of events that an operator or a test adds while it runs, and a record
-// of what the client asked. Asked directly (any other host) it takes:
+// It holds one login and a web menu, given when it starts, a queue of events that an operator or a
+// test adds while it runs, and a record of what the client asked. Asked directly (any other host):
 //   POST /queue     one event: NEW_ORDER|id|timestamp|address|postcode|customer no|delivery or pickup|
 //                   payment|name|phone|house no|qty#item#price|...  or  DELETE_ORDER|id
-//   POST /menu      the web menu that /menu.php answers: CR-separated "0|title" and "level|title|do"
 //   GET  /requests  what the client asked, a line each
-// Usage: mono OrderServer.exe PORT USERNAME PASSWORD
+// Usage: mono OrderServer.exe PORT USERNAME PASSWORD [MENU_FILE]
+// MENU_FILE is what /menu.php answers: "0|title" (a top menu) and "level|title|do" lines, split by CR.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -24,12 +24,13 @@ internal static class OrderServer
 	private static readonly Dictionary<string, string> Rejected = new Dictionary<string, string>();
 	private static readonly HashSet<string> Open = new HashSet<string>();
 	private static readonly List<string> Requests = new List<string>();
-	private static string username, password, menu = "";
+	private static string username, password, menu;
 
 	private static void Main(string[] args)
 	{
 		username = args[1];
 		password = args[2];
+		menu = args.Length > 3 ? File.ReadAllText(args[3]) : "";
 		var listener = new TcpListener(IPAddress.Loopback, int.Parse(args[0]));
 		listener.Start();
 		Console.WriteLine("OrderServer on 127.0.0.1:" + args[0]);
@@ -120,9 +121,6 @@ internal static class OrderServer
 		{
 			case "/queue":
 				Events.Enqueue(body.Trim());
-				return Encoding.UTF8.GetBytes("OK");
-			case "/menu":
-				menu = body;
 				return Encoding.UTF8.GetBytes("OK");
 			case "/requests":
 				return Encoding.UTF8.GetBytes(string.Join("\n", Requests));
