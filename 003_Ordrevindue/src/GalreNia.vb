@@ -1,8 +1,8 @@
 ''' <summary>
 ''' These are Win32 spooler entry points used by PrintText, declared with the ANSI ("A") names. An
 ''' ANSI Declare sends each string character as one byte in the system code page. WritePrinter takes
-''' its data as bytes in that code page, as a string stops at its first NUL under Mono; buf is a
-''' character count. EndDocPrinter is declared as Long here, so callers test it against 0.
+''' its data as those bytes, since Mono ends a string at its first NUL; buf is the string's length.
+''' EndDocPrinter is declared as Long here, so callers test it against 0.
 ''' </summary>
 Public Class GalreNia
 
