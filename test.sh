@@ -11,4 +11,4 @@ tests=003_Ordrevindue/Tests/bin/Debug/net48
 [ -d /dev/snd ] || export ALSA_CONFIG_PATH=$PWD/stubs/asound.conf
 export FONTCONFIG_FILE=$PWD/stubs/fonts.conf
 HOME=$(mktemp -d) LD_PRELOAD=$PWD/$tests/libptymodem.so LANG=da_DK.UTF-8 MONO_IOMAP=all \
-  http_proxy=http://127.0.0.1:18080 MONO_BROWSER_ENGINE=webkit mono "$runner" $tests/Ordrevindue.Tests.dll -noappdomain -parallel none
+  http_proxy=http://127.0.0.1:18080 MONO_BROWSER_ENGINE=webkit timeout 1200 mono "$runner" $tests/Ordrevindue.Tests.dll -noappdomain -parallel none
