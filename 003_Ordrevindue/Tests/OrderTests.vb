@@ -37,14 +37,6 @@ Public Class OrderTests
     End Function
 
     ''' <summary>
-    ''' Clicks as the user does; a dialog that the click opens stays open.
-    ''' </summary>
-    Private Shared Sub Click(ByVal button As Button)
-        button.BeginInvoke(New Action(AddressOf button.PerformClick))
-        button.Invoke(New Action(Sub() Return))
-    End Sub
-
-    ''' <summary>
     ''' The reject dialog's buttons close Form.ActiveForm: the user clicks once the dialog has the focus.
     ''' </summary>
     Private Shared Function RejectReasonDialog() As RejectReason
@@ -92,26 +84,26 @@ Public Class OrderTests
             app.Ui(Sub() app.Form.Close())
             RunningApp.WaitFor(Function() Not app.Ui(Function() app.Form.Visible))
             server.Queue(Order1001)
-            Click(CType(RunningApp.OpenForm("NewOrder"), NewOrder).Button1)
+            RunningApp.Click(CType(RunningApp.OpenForm("NewOrder"), NewOrder).Button1)
             server.WaitUntilAsked("do=CONFIRM_ORDER&id=1001&")
 
             server.Queue(Order1002)
             Dim popUp As NewOrder = RunningApp.OpenForm("NewOrder")
-            Click(popUp.Button2)
+            RunningApp.Click(popUp.Button2)
             Dim reason As RejectReason = RejectReasonDialog()
-            Click(reason.Button1)
+            RunningApp.Click(reason.Button1)
             Assert.True(app.Ui(Function() reason.Visible))
-            Click(reason.Button2)
+            RunningApp.Click(reason.Button2)
             RunningApp.WaitFor(Function() Not app.Ui(Function() reason.Visible))
             Assert.True(app.Ui(Function() popUp.Visible))
-            Click(popUp.Button2)
+            RunningApp.Click(popUp.Button2)
             reason = RejectReasonDialog()
             app.Ui(Sub() reason.tbRejectReason.Text = "Ovnen er i stykker")
-            Click(reason.Button1)
+            RunningApp.Click(reason.Button1)
             server.WaitUntilAsked("do=REJECT_ORDER&id=1002&message=Ovnen er i stykker")
 
             server.Queue(Order1001.Replace("1001", "1003"))
-            Click(CType(RunningApp.OpenForm("NewOrder"), NewOrder).Button3)
+            RunningApp.Click(CType(RunningApp.OpenForm("NewOrder"), NewOrder).Button3)
             RunningApp.WaitFor(Function() app.Ui(Function() app.Form.panelOrder.Visible AndAlso app.Form.btConfirm.Enabled))
         End Using
     End Sub
@@ -122,16 +114,16 @@ Public Class OrderTests
             app.Ui(Sub() app.Form.MenuItem1.PerformClick())
             server.Queue(Order1002)
             RunningApp.WaitFor(Function() app.Ui(Function() app.Form.btReject.Enabled))
-            Click(app.Form.btReject)
+            RunningApp.Click(app.Form.btReject)
             Dim reason As RejectReason = RejectReasonDialog()
             app.Ui(Sub() reason.tbRejectReason.Text = "Vi har lukket")
-            Click(reason.Button1)
+            RunningApp.Click(reason.Button1)
             server.WaitUntilAsked("do=REJECT_ORDER&id=1002&message=Vi har lukket")
             RunningApp.WaitFor(Function() app.Ui(Function() app.Form.wbOrder.Url.Query.Contains("page=order_state")))
 
             server.Queue(Order1002)
             RunningApp.WaitFor(Function() app.Ui(Function() app.Form.btReject.Enabled))
-            Click(app.Form.btReject)
+            RunningApp.Click(app.Form.btReject)
             server.WaitUntilAsked("do=REJECT_ORDER&id=1002&message=Vi har lukket", 2)
         End Using
     End Sub

@@ -51,7 +51,7 @@ Public Class PrintTests
             Assert.Equal(Cp1252.GetBytes(New SolrizaPosPrint().ParsePosData(TestPrint) & Chr(12)), File.ReadAllBytes(spooled))
 
             Directory.Delete(folder, True)
-            app.Form.BeginInvoke(New Action(Sub() app.Form.buttonTestPrint.PerformClick()))
+            RunningApp.Click(app.Form.buttonTestPrint)
             Assert.Equal("Print fejltet - se venligst mere under 'Log'", app.CloseMessageBox())
         End Using
     End Sub

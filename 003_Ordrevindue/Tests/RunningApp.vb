@@ -78,6 +78,14 @@ Public NotInheritable Class RunningApp
                   End Function)
     End Function
 
+    ''' <summary>
+    ''' Clicks as the user does; a dialog that the click opens stays open.
+    ''' </summary>
+    Public Shared Sub Click(ByVal button As Button)
+        button.BeginInvoke(New Action(AddressOf button.PerformClick))
+        button.Invoke(New Action(Sub() Return))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui(Sub()
                GetType(Form1).GetField("AllowEndProgram", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, True)
