@@ -68,14 +68,19 @@ Public NotInheritable Class RunningApp
     End Function
 
     ''' <summary>
-    ''' Waits for a message box, closes it and returns its text.
+    ''' Waits for a message box, closes it (or presses the button of that text as the user does) and
+    ''' returns its text.
     ''' </summary>
-    Public Function CloseMessageBox() As String
+    Public Function CloseMessageBox(Optional ByVal button As String = Nothing) As String
         Dim box As Form = OpenForm("MessageBoxForm")
-        Return Ui(Function()
-                      box.Close()
-                      Return box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
-                  End Function)
+        Dim text As String = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
+        If button Is Nothing Then
+            Ui(Sub() box.Close())
+        Else
+            Dim pressed As Button = box.Controls.OfType(Of Button)().Single(Function(b) b.Text = button)
+            pressed.BeginInvoke(New Action(AddressOf pressed.PerformClick))
+        End If
+        Return text
     End Function
 
     ''' <summary>
@@ -87,10 +92,12 @@ Public NotInheritable Class RunningApp
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ui(Sub()
-               GetType(Form1).GetField("AllowEndProgram", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, True)
-               Form.Close()
-           End Sub)
+        If Not Form.IsDisposed Then
+            Ui(Sub()
+                   GetType(Form1).GetField("AllowEndProgram", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, True)
+                   Form.Close()
+               End Sub)
+        End If
         thread.Join(10000)
     End Sub
 

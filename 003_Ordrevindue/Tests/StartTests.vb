@@ -3,10 +3,15 @@ Imports Microsoft.Win32
 
 Public Class StartTests
 
-    ' The number of icons docked in the tray: trayer's "panel" window and each icon's socket have children.
+    Private Shared Function XWinInfo(ByVal arguments As String) As String
+        Return Process.Start(New ProcessStartInfo("xwininfo", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
+    End Function
+
+    ' The number of icons shown in the tray: the viewable windows in the sockets of trayer's "panel"
+    ' window (a hidden icon stays docked, unmapped).
     Private Shared Function TrayIcons() As Integer
-        Dim xwininfo As Process = Process.Start(New ProcessStartInfo("xwininfo", "-name panel -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Return Regex.Matches(xwininfo.StandardOutput.ReadToEnd(), "\d+ child(ren)?:").Count - 1
+        Dim icons As MatchCollection = Regex.Matches(XWinInfo("-name panel -tree"), "^ {8}(0x[0-9a-f]+)", RegexOptions.Multiline)
+        Return icons.Cast(Of Match)().Count(Function(icon) XWinInfo("-id " & icon.Groups(1).Value).Contains("IsViewable"))
     End Function
 
     <Fact>
@@ -15,6 +20,23 @@ Public Class StartTests
         Using app As New RunningApp
             RunningApp.WaitFor(Function() app.Log.Contains("CLIENT: Starter Ordrevindue - Version 3.26..."))
             RunningApp.WaitFor(Function() TrayIcons() = iconsBefore + 1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AfslutAsksFirstAndEndsTheProgramOnYesOnly()
+        Dim iconsBefore As Integer = TrayIcons()
+        Using app As New RunningApp
+            RunningApp.WaitFor(Function() TrayIcons() = iconsBefore + 1)
+            Dim afslut As Action = AddressOf app.Form.MenuItem3.PerformClick
+            app.Form.BeginInvoke(afslut)
+            Assert.StartsWith("Afslut Ordrevinduet nu?", app.CloseMessageBox("No"))
+            Assert.False(app.Ui(Function() app.Form.IsDisposed))
+            Assert.Equal(iconsBefore + 1, TrayIcons())
+
+            app.Form.BeginInvoke(afslut)
+            app.CloseMessageBox("Yes")
+            RunningApp.WaitFor(Function() app.Form.IsDisposed AndAlso TrayIcons() = iconsBefore)
         End Using
     End Sub
 
