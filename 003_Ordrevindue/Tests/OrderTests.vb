@@ -93,6 +93,7 @@ Public Class OrderTests
             Dim reason As RejectReason = RejectReasonDialog()
             RunningApp.Click(reason.Button1)
             Assert.True(app.Ui(Function() reason.Visible))
+            app.Ui(Sub() reason.tbRejectReason.Text = "Fortrudt")
             RunningApp.Click(reason.Button2)
             RunningApp.WaitFor(Function() Not app.Ui(Function() reason.Visible))
             Assert.True(app.Ui(Function() popUp.Visible))

@@ -446,6 +446,12 @@ Public Class Form1
     Private Sub new_order(ByVal order_data As Array)
         ' Vis ny besked i webbrowser og vis Ordrevindue, hvis det er nødvendigt
         Try
+            ' Invoke, da sub er kaldt fra en anden thread og webbrowseren hører til main thread
+            If Me.InvokeRequired Then
+                Me.Invoke(New Action(Of Array)(AddressOf new_order), New Object() {order_data})
+                Exit Sub
+            End If
+
             ' Navigate
             Me.current_order_data = order_data
             Dim orderUri As New Uri("http://portal.example/?module=Veldatec_dk&page=order2html&id=" & order_data(1) & "&timestamp=" & order_data(2))

@@ -40,6 +40,7 @@ Public Class NewOrder
 			return_value = "reject"
 			Me.Close()
 		End If
+		rr.Dispose()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click

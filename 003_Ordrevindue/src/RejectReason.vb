@@ -1,5 +1,5 @@
 ''' <summary>
-''' The caller reads tbRejectReason.Text after ShowDialog returns.
+''' The caller reads tbRejectReason.Text after ShowDialog returns; Annuller empties it first.
 ''' </summary>
 Public Class RejectReason
 
@@ -22,6 +22,7 @@ Public Class RejectReason
 	End Sub
 
 	Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+		tbRejectReason.Text = ""
 		Form.ActiveForm.Close()
 	End Sub
 End Class

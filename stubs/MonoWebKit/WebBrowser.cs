@@ -2,7 +2,8 @@
 // assembly "mono-webkit" when MONO_BROWSER_ENGINE=webkit. It is no renderer: it draws nothing and
 // runs no script. Navigation.Go fetches the page over HTTP (through http_proxy, as WebClient does)
 // and raises LoadStarted, LoadCommited and LoadFinished on the thread that called Load, the UI
-// thread, as a real engine does; the loaded document answers its Url and nothing else.
+// thread, as a real engine does; like a real engine it refuses a navigation from another thread.
+// The loaded document answers its Url and nothing else.
 using System;
 using System.Net;
 using System.Runtime.Remoting.Messaging;
@@ -46,6 +47,10 @@ namespace Mono.WebKit
 
 		public void Go(string address)
 		{
+			if (owner.InvokeRequired)
+			{
+				throw new InvalidOperationException("The browser was called from a thread other than its own.");
+			}
 			int navigation = Interlocked.Increment(ref navigations);
 			ThreadPool.QueueUserWorkItem(delegate
 			{
