@@ -24,6 +24,7 @@ Public Class Form1
     Private last_reject_order As String = ""
     Private last_reject_reason As String = ""
     Private my_log As String = ""
+    Private my_log_lock As New Object
     Private timeoutServer As Integer = 0
     Private timeoutSerialPort As Integer = 0
     Private TimerOrderCount As Integer = 0
@@ -117,7 +118,7 @@ Public Class Form1
         Me.wbWeb.ObjectForScripting = SolrizaJS
 
         ' Navigate til order_state
-        Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Me.tbUsername.Text & "&password=" & Me.tbPassword.Text & "&version=" & program_version)
+        Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Uri.EscapeDataString(Me.tbUsername.Text) & "&password=" & Uri.EscapeDataString(Me.tbPassword.Text) & "&version=" & program_version)
 
         ' Hent menu data
         menuData = GetSetting("Veldatec", "Settings", "Menu", "0|Indlæser menu for første gang...")
@@ -239,7 +240,7 @@ Public Class Form1
         Try
 
             ' Lav og kald URL
-            Dim url As String = "http://orders.example/?username=" & Me.tbUsername.Text & "&password=" & Me.tbPassword.Text & "&do=" & do_ & "&id=" & id & "&message=" & message
+            Dim url As String = "http://orders.example/?username=" & Uri.EscapeDataString(Me.tbUsername.Text) & "&password=" & Uri.EscapeDataString(Me.tbPassword.Text) & "&do=" & do_ & "&id=" & Uri.EscapeDataString(id) & "&message=" & Uri.EscapeDataString(message)
             Dim requestUri As New Uri(url)
             response_original = page.DownloadString(requestUri)
 
@@ -334,6 +335,10 @@ Public Class Form1
                             If cbDiamond.Checked Then
                                 Try
 
+                                    ' Egen forbindelse, da main thread bruger diamond_conn og diamond_cmd, når en ordre bekræftes
+                                    Dim diamond_conn As New OleDbConnection With {.ConnectionString = Me.diamond_conn.ConnectionString}
+                                    Dim diamond_cmd As New OleDbCommand
+
                                     ' Opret forbindelse til Diamond Basic
                                     Try
                                         diamond_conn.Open()
@@ -412,17 +417,19 @@ Public Class Form1
         ' Gør console glad
         Console.WriteLine(from & ": " & txt)
 
-        ' Tilføj nye log text
-        Me.my_log = Now.ToString & " - " & from & ": " & txt & vbNewLine & my_log
+        ' Tilføj nye log text - SyncLock, da add_log kaldes fra flere threads
+        SyncLock my_log_lock
+            Me.my_log = Now.ToString & " - " & from & ": " & txt & vbNewLine & my_log
 
-        ' Trim length af log
-        If Len(my_log) > 1500 Then
-            Dim tmp As Integer = InStr(1500, my_log, vbNewLine, CompareMethod.Text)
-            If tmp > 0 Then
-                my_log = my_log.Substring(0, tmp - 1)
+            ' Trim length af log
+            If Len(my_log) > 1500 Then
+                Dim tmp As Integer = InStr(1500, my_log, vbNewLine, CompareMethod.Text)
+                If tmp > 0 Then
+                    my_log = my_log.Substring(0, tmp - 1)
+                End If
+
             End If
-
-        End If
+        End SyncLock
 
         ' Opdatér log tektboks
         Me.timerLogUpdate.Enabled = True
@@ -563,7 +570,7 @@ Public Class Form1
 
                         ' Slet current_order_data og navigate tilbage til order_state
                         current_order_data = {}
-                        Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Me.tbUsername.Text & "&password=" & Me.tbPassword.Text & "&version=" & program_version)
+                        Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Uri.EscapeDataString(Me.tbUsername.Text) & "&password=" & Uri.EscapeDataString(Me.tbPassword.Text) & "&version=" & program_version)
 
                     Else
 
@@ -750,6 +757,7 @@ Public Class Form1
         Else
 
             ' Ordre kunne ikke bekræftes
+            state_text = "Kunne ikke bekræfte bestillingsnr. " & current_order_data(1) & "..."
             add_log("CLIENT", "Kunne ikke bekræfte bestillingsnr. " & current_order_data(1) & " (" & response(0) & ")")
 
         End If
@@ -849,7 +857,7 @@ Public Class Form1
 
         ' Slet current_order_data og navigate tilbage til order_state
         current_order_data = {}
-        Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Me.tbUsername.Text & "&password=" & Me.tbPassword.Text & "&version=" & program_version)
+        Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Uri.EscapeDataString(Me.tbUsername.Text) & "&password=" & Uri.EscapeDataString(Me.tbPassword.Text) & "&version=" & program_version)
 
         ' Hvis der var et panel før, så tilbage til det
         If Me.CurrentPanel <> "" Then
@@ -895,7 +903,7 @@ Public Class Form1
                     add_log("SERVER", "REJECT_OK")
                     state = "OK"
                 Else
-                    state_text = "Bestillingsnr. " & current_order_data(1) & " afvist..."
+                    state_text = "Kunne ikke afvise bestillingsnr. " & current_order_data(1) & "..."
                     add_log("CLIENT", "Kunne ikke afvise bestillingsnr. " & current_order_data(1) & " (" & response(0) & ")")
                 End If
 
@@ -905,7 +913,7 @@ Public Class Form1
 
                 ' Nulstil current_order_data og navigate tilbage til order_state
                 current_order_data = {}
-                Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Me.tbUsername.Text & "&password=" & Me.tbPassword.Text & "&version=" & program_version)
+                Me.wbOrder.Navigate("http://portal.example/?module=Veldatec_dk&page=order_state&username=" & Uri.EscapeDataString(Me.tbUsername.Text) & "&password=" & Uri.EscapeDataString(Me.tbPassword.Text) & "&version=" & program_version)
 
                 ' Hvis der var et panel før, så tilbage til det
                 If Me.CurrentPanel <> "" Then
@@ -930,7 +938,7 @@ Public Class Form1
                 add_log("SERVER", "REJECT_OK")
                 state = "OK"
             Else
-                state_text = "Bestillingsnr. " & current_order_data(1) & " afvist..."
+                state_text = "Kunne ikke afvise bestillingsnr. " & current_order_data(1) & "..."
                 add_log("CLIENT", "Kunne ikke afvise bestillingsnr. " & current_order_data(1) & " (" & response(0) & ")")
             End If
 
@@ -1256,7 +1264,7 @@ Public Class Form1
         End Try
 
         ' Navigere web obrowser
-        Me.wbWeb.Navigate("http://portal.example/?module=Veldatec_dk&page=pizzeria2&do=" & do_ & "&username=" & tbUsername.Text & "&password=" & tbPassword.Text & "&version=" & program_version)
+        Me.wbWeb.Navigate("http://portal.example/?module=Veldatec_dk&page=pizzeria2&do=" & do_ & "&username=" & Uri.EscapeDataString(tbUsername.Text) & "&password=" & Uri.EscapeDataString(tbPassword.Text) & "&version=" & program_version)
 
         ' Gå til internet browser
         ShowPanel("web")
@@ -1292,6 +1300,7 @@ Public Class Form1
             Else
                 regkey.DeleteValue("Ordrevindue")
             End If
+            regkey.Close()
 
         Catch ex As Exception
             add_log("EXCEPTION", ex.Message)

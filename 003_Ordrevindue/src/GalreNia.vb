@@ -2,7 +2,7 @@
 ''' These are Win32 spooler entry points used by PrintText, declared with the ANSI ("A") names. An
 ''' ANSI Declare sends each string character as one byte in the system code page. WritePrinter takes
 ''' its data as those bytes, since Mono ends a string at its first NUL; buf is the string's length.
-''' EndDocPrinter is declared as Long here, so callers test it against 0.
+''' EndDocPrinter returns its BOOL as Integer, so callers test it against 0.
 ''' </summary>
 Public Class GalreNia
 
@@ -44,6 +44,6 @@ Public Class GalreNia
 
     'EndDocPrinter : Notify the spooler that the document is complete.
     Declare Function EndDocPrinter Lib "winspool.drv" _
-              (ByVal hPrinter As Integer) As Long
+              (ByVal hPrinter As Integer) As Integer
 
 End Class

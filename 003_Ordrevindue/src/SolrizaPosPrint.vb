@@ -223,7 +223,8 @@ Public Class SolrizaPosPrint
 
     ''' <summary>
     ''' Spooler calls must run in order: open, start document, start page, write, end page, end
-    ''' document, close. The first failure returns its error code.
+    ''' document, close. The first failure returns its error code; a started document is ended and
+    ''' an open printer closed first.
     ''' </summary>
     Public Function PrintText(ByVal txt As String) As Integer
         Dim hPrinter As Integer 'Our printer object (long)
@@ -260,18 +261,23 @@ Public Class SolrizaPosPrint
         'allows us to open a stream (buffer) to send the printer
         If (Not spd.StartDocPrinter(hPrinter, 1, doc)) Then
             PrintText = Err.LastDllError
+            spd.ClosePrinter(hPrinter)
             Exit Function
         End If
 
         'Notify the spooler that we're sending a page
         If (Not spd.StartPagePrinter(hPrinter)) Then
             PrintText = Err.LastDllError
+            spd.EndDocPrinter(hPrinter)
+            spd.ClosePrinter(hPrinter)
             Exit Function
         End If
 
         'Write data to buffer
         If (Not spd.WritePrinter(hPrinter, System.Text.Encoding.Default.GetBytes(str), str.Length, Length)) Then
             PrintText = Err.LastDllError
+            spd.EndDocPrinter(hPrinter)
+            spd.ClosePrinter(hPrinter)
             Exit Function
         End If
 
@@ -279,12 +285,15 @@ Public Class SolrizaPosPrint
         'End the page
         If (Not spd.EndPagePrinter(hPrinter)) Then
             PrintText = Err.LastDllError
+            spd.EndDocPrinter(hPrinter)
+            spd.ClosePrinter(hPrinter)
             Exit Function
         End If
 
         'End the document 
         If (spd.EndDocPrinter(hPrinter) = 0) Then
             PrintText = Err.LastDllError
+            spd.ClosePrinter(hPrinter)
             Exit Function
         End If
 

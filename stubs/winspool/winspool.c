@@ -76,7 +76,7 @@ int32_t EndPagePrinter(int32_t printer)
 	return printer >= 0;
 }
 
-int64_t EndDocPrinter(int32_t printer)
+int32_t EndDocPrinter(int32_t printer)
 {
 	return printer >= 0;
 }
