@@ -18,7 +18,7 @@ fi
 port=${ORDER_SERVER_PORT:-18080}
 mono stubs/OrderServer/bin/Debug/net48/OrderServer.exe $port "${ORDER_USERNAME:-pizza}" "${ORDER_PASSWORD:-hemmelig}" $ORDER_MENU_FILE &
 trap "kill $!" EXIT
-bin=$PWD/003_Ordrevindue/src/bin/Debug/net48
+bin=$PWD/Ordrevindue/src/bin/Debug/net48
 [ -d /dev/snd ] || export ALSA_CONFIG_PATH=$PWD/stubs/asound.conf
 export FONTCONFIG_FILE=$PWD/stubs/fonts.conf
 export LANG=da_DK.UTF-8 MONO_IOMAP=all LD_PRELOAD=$bin/libptymodem.so http_proxy=http://127.0.0.1:$port MONO_BROWSER_ENGINE=webkit

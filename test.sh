@@ -7,7 +7,7 @@ set -e
 cd "$(dirname "$0")"
 dotnet build Ordrevindue.slnx
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-tests=003_Ordrevindue/Tests/bin/Debug/net48
+tests=Ordrevindue/Tests/bin/Debug/net48
 [ -d /dev/snd ] || export ALSA_CONFIG_PATH=$PWD/stubs/asound.conf
 export FONTCONFIG_FILE=$PWD/stubs/fonts.conf
 HOME=$(mktemp -d) LD_PRELOAD=$PWD/$tests/libptymodem.so LANG=da_DK.UTF-8 MONO_IOMAP=all \
