@@ -1379,7 +1379,7 @@ Public Class Form1
         save_settings()
     End Sub
 
-    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonTestPrint.Click
+    Private Sub buttonTestPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonTestPrint.Click
 
         Dim Test As String = "control|double_height" & vbCrLf & _
                    "control|align_center" & vbCrLf & _
