@@ -1050,7 +1050,7 @@ Public Class Form1
                 Next
 
                 ' Split menu op i en array og rediger nu
-                Dim menuLines() As String = menuData.Split(Chr(13))
+                Dim menuLines() As String = menuData.Split(vbCr)
 
                 ' Loop igennem menu
                 Dim parentItem As New ToolStripMenuItem

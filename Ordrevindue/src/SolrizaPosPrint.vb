@@ -240,7 +240,7 @@ Public Class SolrizaPosPrint
         spd = New GalreNia()
 
         ' The RAW datatype passes the trailing form feed to the printer unchanged.
-        str = ParsePosData(txt) + Chr(12)
+        str = ParsePosData(txt) + vbFormFeed
 
         doc.pDocName = "Ordrevindue" 'Name of document in spool queue
         doc.pDatatype = "RAW"        'RAW format (TEXT doesn't print Chr(12))
