@@ -320,7 +320,7 @@ Public Class Form1
                             ' Vis information
                             new_order(response)
 
-                            If current_order_data(1).ToString.StartsWith("MESSAGE_") Then
+                            If current_order_data(1).StartsWith("MESSAGE_") Then
                                 msg = "Besked " & response(1) & " modtaget..."
                             Else
                                 msg = "Bestillingsnr. " & response(1) & " modtaget..."
@@ -516,10 +516,10 @@ Public Class Form1
         If IsArray(current_order_data) And current_order_data.Length > 2 Then
 
             ' Skal ordre accepteres automatisk?
-            If cbAutoConfirm.Checked Or current_order_data(1).ToString.StartsWith("MESSAGE_") Then
+            If cbAutoConfirm.Checked Or current_order_data(1).StartsWith("MESSAGE_") Then
 
                 ' Accepter automatisk
-                If current_order_data(1).ToString.StartsWith("MESSAGE_") Then
+                If current_order_data(1).StartsWith("MESSAGE_") Then
                     show_info("Besked " & current_order_data(1) & " modtaget...")
                 Else
                     show_info("Bestillingsnr. " & current_order_data(1) & " automatisk bekræftet...")
@@ -625,12 +625,12 @@ Public Class Form1
                     diamond_cmd.Connection = diamond_conn
 
                     ' Fjern ' fra addresse og by
-                    Dim Adresse As String = Me.current_order_data(3).ToString.Replace("'", "")
-                    Dim Postnr As String = Me.current_order_data(4).ToString.Replace("'", "")
-                    Dim Kundenr As String = Me.current_order_data(5).ToString.Replace("'", "")
-                    Dim Navn As String = Me.current_order_data(8).ToString.Replace("'", "")
-                    Dim Telefonnr As String = Me.current_order_data(9).ToString.Replace("'", "")
-                    Dim Nr As String = Me.current_order_data(10).ToString.Replace("'", "")
+                    Dim Adresse As String = Me.current_order_data(3).Replace("'", "")
+                    Dim Postnr As String = Me.current_order_data(4).Replace("'", "")
+                    Dim Kundenr As String = Me.current_order_data(5).Replace("'", "")
+                    Dim Navn As String = Me.current_order_data(8).Replace("'", "")
+                    Dim Telefonnr As String = Me.current_order_data(9).Replace("'", "")
+                    Dim Nr As String = Me.current_order_data(10).Replace("'", "")
 
                     ' Sæt ukendt kunde til 00000000
                     If Kundenr = "" Then
@@ -697,7 +697,7 @@ Public Class Form1
                     Dim antal As String
                     Dim item As Array
                     For i = 11 To current_order_data.Length - 1
-                        item = current_order_data(i).ToString.Split("#")
+                        item = current_order_data(i).Split("#")
                         If item.Length = 3 Then
 
                             ' Sæt default tal og pris
@@ -712,11 +712,11 @@ Public Class Form1
                             End If
 
                             ' Gem Kort, kontant og kreditkort betalinger
-                            If current_order_data(7).ToString = "online_dankort" Then
+                            If current_order_data(7) = "online_dankort" Then
                                 prisKort = CDbl(item(2).ToString.Replace(".", ","))
-                            ElseIf current_order_data(7).ToString = "credit" Then
+                            ElseIf current_order_data(7) = "credit" Then
                                 prisKredit = CDbl(item(2).ToString.Replace(".", ","))
-                            ElseIf current_order_data(7).ToString <> "cash" Then
+                            ElseIf current_order_data(7) <> "cash" Then
                                 prisKontant = CDbl(item(2).ToString.Replace(".", ","))
                             End If
 
@@ -1392,9 +1392,7 @@ Public Class Form1
 
         Dim pos As New SolrizaPosPrint
 
-        Dim print As Boolean = pos.PrintPosData(Test)
-
-        If Not print Then
+        If Not pos.PrintPosData(Test) Then
             MsgBox("Print fejltet - se venligst mere under 'Log'")
         End If
 

@@ -14,16 +14,9 @@ Public Class SolrizaPosPrint
         If Form1.cbPrintPort.Text = "bonprint" Then
 
             Form1.add_log("PRINT", "Printer via bonprint")
-            Dim temp As Integer
-            temp = PrintText(data)
-
             ' PrintText returns 0 on success. Otherwise it returns the Win32 error of the first
             ' spooler call that failed.
-            If temp = 0 Then
-                Return True
-            Else
-                Return False
-            End If
+            Return PrintText(data) = 0
         Else
             Form1.add_log("PRINT", "Printer via serielport " + Form1.cbPrintPort.Text)
 
@@ -232,8 +225,6 @@ Public Class SolrizaPosPrint
         Dim str As String
         Dim spd As GalreNia
         Dim Length As Integer = 0
-        Dim pos As Integer = 0
-        Dim size As Integer = 0
 
         doc = New DOCINFO()
 
