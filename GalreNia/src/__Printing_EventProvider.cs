@@ -13,30 +13,10 @@ namespace GalreNia
 
 		private void Init()
 		{
-			UCOMIConnectionPoint uCOMIConnectionPoint = null;
-			Guid gUID_Printing_Event = new Guid(new byte[]
-			{
-				44,
-				149,
-				45,
-				112,
-				217,
-				180,
-				19,
-				79,
-				151,
-				22,
-				83,
-				74,
-				149,
-				242,
-				73,
-				10
-			});
+			Guid guid = typeof(__Printing).GUID;
 			// Init must run before any sink is added; the connection point it finds carries every
 			// event subscription.
-			this.m_ConnectionPointContainer.FindConnectionPoint(ref gUID_Printing_Event, out uCOMIConnectionPoint);
-			this.m_ConnectionPoint = uCOMIConnectionPoint;
+			this.m_ConnectionPointContainer.FindConnectionPoint(ref guid, out this.m_ConnectionPoint);
 			// Keeps the sink helpers alive so the component's callbacks stay reachable until they
 			// are unadvised.
 			this.m_aEventSinkHelpers = new ArrayList();
