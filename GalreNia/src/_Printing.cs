@@ -8,8 +8,8 @@ namespace GalreNia
 	public interface _Printing
 	{
 		/// <summary>
-		/// Fills the seven IDispatch slots so later methods land on the right vtable offsets;
-		/// removing it shifts every call.
+		/// Holds the 482 vtable slots before Test (the runtime reads the count from the name's
+		/// end) so later methods land on the right vtable offsets; removing it shifts every call.
 		/// </summary>
 		[SpecialName]
 		void _VtblGap7_482();
