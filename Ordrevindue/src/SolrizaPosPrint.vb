@@ -223,12 +223,9 @@ Public Class SolrizaPosPrint
         Dim hPrinter As Integer 'Our printer object (long)
         Dim doc As DOCINFO
         Dim str As String
-        Dim spd As GalreNia
         Dim Length As Integer = 0
 
         doc = New DOCINFO()
-
-        spd = New GalreNia()
 
         ' The RAW datatype passes the trailing form feed to the printer unchanged.
         str = ParsePosData(txt) + vbFormFeed
@@ -243,52 +240,52 @@ Public Class SolrizaPosPrint
         End If
 
         'Get a handle to the printer
-        If (Not spd.OpenPrinter(PrinterName, hPrinter, 0)) Then
+        If (Not GalreNia.OpenPrinter(PrinterName, hPrinter, 0)) Then
             PrintText = Err.LastDllError
             Exit Function
         End If
 
         'Notify the spooler that we want to print
         'allows us to open a stream (buffer) to send the printer
-        If (Not spd.StartDocPrinter(hPrinter, 1, doc)) Then
+        If (Not GalreNia.StartDocPrinter(hPrinter, 1, doc)) Then
             PrintText = Err.LastDllError
-            spd.ClosePrinter(hPrinter)
+            GalreNia.ClosePrinter(hPrinter)
             Exit Function
         End If
 
         'Notify the spooler that we're sending a page
-        If (Not spd.StartPagePrinter(hPrinter)) Then
+        If (Not GalreNia.StartPagePrinter(hPrinter)) Then
             PrintText = Err.LastDllError
-            spd.EndDocPrinter(hPrinter)
-            spd.ClosePrinter(hPrinter)
+            GalreNia.EndDocPrinter(hPrinter)
+            GalreNia.ClosePrinter(hPrinter)
             Exit Function
         End If
 
         'Write data to buffer
-        If (Not spd.WritePrinter(hPrinter, System.Text.Encoding.Default.GetBytes(str), str.Length, Length)) Then
+        If (Not GalreNia.WritePrinter(hPrinter, System.Text.Encoding.Default.GetBytes(str), str.Length, Length)) Then
             PrintText = Err.LastDllError
-            spd.EndDocPrinter(hPrinter)
-            spd.ClosePrinter(hPrinter)
+            GalreNia.EndDocPrinter(hPrinter)
+            GalreNia.ClosePrinter(hPrinter)
             Exit Function
         End If
 
 
         'End the page
-        If (Not spd.EndPagePrinter(hPrinter)) Then
+        If (Not GalreNia.EndPagePrinter(hPrinter)) Then
             PrintText = Err.LastDllError
-            spd.EndDocPrinter(hPrinter)
-            spd.ClosePrinter(hPrinter)
+            GalreNia.EndDocPrinter(hPrinter)
+            GalreNia.ClosePrinter(hPrinter)
             Exit Function
         End If
 
         'End the document 
-        If (spd.EndDocPrinter(hPrinter) = 0) Then
+        If (GalreNia.EndDocPrinter(hPrinter) = 0) Then
             PrintText = Err.LastDllError
-            spd.ClosePrinter(hPrinter)
+            GalreNia.ClosePrinter(hPrinter)
             Exit Function
         End If
 
-        If (Not spd.ClosePrinter(hPrinter)) Then
+        If (Not GalreNia.ClosePrinter(hPrinter)) Then
             PrintText = Err.LastDllError
             Exit Function
         End If
