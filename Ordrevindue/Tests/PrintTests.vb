@@ -48,7 +48,7 @@ Public Class PrintTests
         Using app As RunningApp = PrintPort("bonprint")
             app.Ui(Sub() app.Form.buttonTestPrint.PerformClick())
             Dim spooled As String = Directory.GetFiles(folder).Single()
-            Assert.Equal(Cp1252.GetBytes(New SolrizaPosPrint().ParsePosData(TestPrint) & Chr(12)), File.ReadAllBytes(spooled))
+            Assert.Equal(Cp1252.GetBytes(New SolrizaPosPrint().ParsePosData(TestPrint) & vbFormFeed), File.ReadAllBytes(spooled))
 
             Directory.Delete(folder, True)
             RunningApp.Click(app.Form.buttonTestPrint)

@@ -32,7 +32,7 @@ Public NotInheritable Class ShopServer
     ''' How many times the client has asked for something that contains the text.
     ''' </summary>
     Public Function Asked(ByVal text As String) As Integer
-        Return Send("requests").Split(ChrW(10)).Count(Function(request) request.Contains(text))
+        Return Send("requests").Split(vbLf).Count(Function(request) request.Contains(text))
     End Function
 
     Public Sub WaitUntilAsked(ByVal text As String, Optional ByVal times As Integer = 1)
